@@ -71,7 +71,7 @@ Public Class FrmMainTests
         dialog.Controls.OfType(Of Button).First(Function(b) b.Text = caption).PerformClick()
     End Sub
 
-    Private Sub Raise(control As Control, handler As String, e As EventArgs)
+    Private Shared Sub Raise(control As Control, handler As String, e As EventArgs)
         GetType(Control).GetMethod(handler, Hidden).Invoke(control, {e})
     End Sub
 
