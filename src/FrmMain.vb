@@ -79,8 +79,9 @@ Public Class FrmMain
         End If
 
         ' Val reads only the leading number, so "abc" gives 0 and is rejected by the range check
-        ' below, while "3x" is read as 3.
-        Loc_MaxNest = CInt(Val(Me.txtMaxHierarchy.Text))
+        ' below, while "3x" is read as 3. A number outside 0 to 101 is held at those bounds, which
+        ' the check also rejects, so that CInt cannot overflow.
+        Loc_MaxNest = CInt(Math.Max(0, Math.Min(101, Val(Me.txtMaxHierarchy.Text))))
         If Loc_MaxNest < 1 Or Loc_MaxNest > 100 Then
             Call DoDispErrMsg1()
             Return -1
@@ -201,6 +202,11 @@ Public Class FrmMain
 
         Call DoControlEnableDisable(True)
 
+        ' The window is closed here if it was asked to close during the walk.
+        If Loc_Stop <> 0 Then
+            Me.Close()
+        End If
+
     End Sub
 
     Private Sub btnTextOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTextOut.Click
@@ -259,6 +265,11 @@ Public Class FrmMain
 
         Call DoControlEnableDisable(True)
 
+        ' The window is closed here if it was asked to close during the walk.
+        If Loc_Stop <> 0 Then
+            Me.Close()
+        End If
+
     End Sub
 
     Private Sub btnEnd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnd.Click
@@ -267,6 +278,17 @@ Public Class FrmMain
         Loc_Stop = 1
 
         Me.Close()
+
+    End Sub
+
+    Private Sub FrmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+
+        ' During a walk the buttons are disabled. The walk is stopped, and the window is closed once
+        ' it has returned.
+        If Me.btnStart.Enabled = False Then
+            Loc_Stop = 1
+            e.Cancel = True
+        End If
 
     End Sub
 
@@ -337,6 +359,9 @@ Public Class FrmMain
                 System.IO.SearchOption.TopDirectoryOnly)
 
             For Each in_dir In arrayInDir
+                ' Every tenth line the clicks made during the walk are handled, so that 終了 can stop
+                ' it. Handling them at each line would slow the walk down a great deal.
+                If Loc_SaveFileLineCnt Mod 10 = 0 Then Application.DoEvents()
                 If Loc_Stop <> 0 Then
                     Exit Sub
                 End If
@@ -347,9 +372,13 @@ Public Class FrmMain
 
                 'ログ出力
                 If Loc_SelectOut <> 0 Then
-                    ' The return code is not checked here, so a failed write does not stop the
-                    ' walk.
+                    ' A failed write closes the file, so the error is shown and no more lines are
+                    ' written.
                     iWork = DoTextOut(Loc_SaveFileFullPath, Loc_SaveFileLineCnt, strResult)
+                    If iWork <> 0 Then
+                        Call DoDispErrMsg3()
+                        Loc_SelectOut = 0
+                    End If
                 End If
 
                 ' The count grows in display mode too, so the C_MaxLine cap also limits a run that

@@ -166,8 +166,21 @@ Public Class FrmMainTests
 
     <Fact>
     Public Sub EndClosesTheWindow()
-        form.btnEnd.PerformClick()
+        Dim idle As New FolderStructure.FrmMain()
+        idle.Show()
+        idle.btnEnd.PerformClick()
+        Assert.True(idle.IsDisposed)
+
+        ' During a walk, 終了 stops it and the window closes once it has returned.
+        MakeFolders(Enumerable.Range(0, 100).Select(Function(i) CStr(i)).ToArray())
+        form.txtParentFolder.Text = root
+        Dim timer As New Timer With {.Interval = 1}
+        AddHandler timer.Tick, Sub() form.btnEnd.PerformClick()
+        timer.Start()
+        form.btnStart.PerformClick()
+        timer.Dispose()
         Assert.True(form.IsDisposed)
+        Assert.InRange(Lines().Length, 1, 100)
     End Sub
 
     <Fact>
