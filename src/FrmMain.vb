@@ -68,7 +68,7 @@ Public Class FrmMain
     ''' Returns -1 for a bad depth and -2 for a missing folder. Callers treat any negative value as
     ''' a reason to abort.
     ''' </summary>
-    Private Function DoGetScreen() As Object
+    Private Function DoGetScreen() As Integer
 
         '不要な空白の除去
         Me.txtMaxHierarchy.Text = Me.txtMaxHierarchy.Text.Trim
