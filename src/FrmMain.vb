@@ -138,7 +138,7 @@ Public Class FrmMain
         ' Only the first dropped item is used. If it is a file rather than a folder, the text box
         ' is left unchanged.
         If System.IO.Directory.Exists(strList(0)) = True Then
-            Me.txtParentFolder.Text = strList(0).ToString
+            Me.txtParentFolder.Text = strList(0)
         End If
 
 
